@@ -293,7 +293,11 @@ Public Class SQLBatch
     Private Sub RichTextBox1_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RichTextBox1.SelectionChanged
         If Format = False Then
             RichTextBox1.SelectionBackColor = Color.Yellow
-            RichTextBox1.SelectionFont = New Font(RichTextBox1.SelectionFont, FontStyle.Bold)
+            ' Mono's RichTextBox throws here when the caret stands on an empty line.
+            Try
+                RichTextBox1.SelectionFont = New Font(RichTextBox1.SelectionFont, FontStyle.Bold)
+            Catch ex As NullReferenceException
+            End Try
             RichTextBox1.SelectionColor = Color.Red
         End If
     End Sub
