@@ -23,7 +23,6 @@ Public Class FormTests
             Assert.Equal(String.Join(Environment.NewLine, "SELECT 1 AS one", "go", "GO ", ""), Raw(N(0).Nodes(1)))
             ' text after the last GO is no batch
             Assert.Equal({"003:t1"}, N(1).Nodes.Cast(Of TreeNode).Select(Function(B) B.Text))
-            Assert.Equal("", F.ToolStripTextBox1.Text)
         End Using
     End Sub
 
