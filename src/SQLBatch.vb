@@ -48,6 +48,15 @@ Public Class SQLBatch
                     SB.AppendLine(S1)
                 End If
             Loop
+            ' Text after the last GO, or in a file with no GO, is the file's last batch.
+            If SB.ToString.Trim <> "" Then
+                Tag1 = New System.Collections.Specialized.StringDictionary
+                Tag1.Add("Raw", SB.ToString)
+                S2 = k.ToString("D3") + ":" + GetBatchName(SB.ToString)
+                BNode = Node1.Nodes.Add(S2, S2, "i5.ico", "i0.ico")
+                BNode.Tag = Tag1
+                k += 1
+            End If
             SR.Close()
         Next
 
@@ -129,6 +138,7 @@ Public Class SQLBatch
         ' выполнение 
         Dim current As Boolean = False
         My.Application.DoEvents()
+        If TreeView1.Nodes.Count = 0 Then Return
         Dim FullPath As String = TreeView1.Nodes(0).FullPath
 
         If TreeView1.SelectedNode IsNot Nothing Then FullPath = TreeView1.SelectedNode.FullPath

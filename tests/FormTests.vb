@@ -15,14 +15,15 @@ Public Class FormTests
     <Fact>
     Public Sub LoadSplitsScriptsAtGoLinesAndNumbersOnAcrossFiles()
         Using F = Open(AddressOf Cancel, "CREATE TABLE t1 (id int)\nGO\nSELECT 1 AS one\ngo\nGO \nGO\n".Replace("\n", vbLf),
-                       "INSERT INTO t1 VALUES (1)\nGO\nnot ended".Replace("\n", vbLf))
+                       "INSERT INTO t1 VALUES (1)\nGO\nDROP TABLE t2 -- no GO".Replace("\n", vbLf))
             Dim N As TreeNodeCollection = F.TreeView1.Nodes
             Assert.Equal(2, N.Count)
             Assert.Equal({"001:t1", "002:1"}, N(0).Nodes.Cast(Of TreeNode).Select(Function(B) B.Text))
             Assert.Equal("CREATE TABLE t1 (id int)" & Environment.NewLine, Raw(N(0).Nodes(0)))
             Assert.Equal(String.Join(Environment.NewLine, "SELECT 1 AS one", "go", "GO ", ""), Raw(N(0).Nodes(1)))
-            ' text after the last GO is no batch
-            Assert.Equal({"003:t1"}, N(1).Nodes.Cast(Of TreeNode).Select(Function(B) B.Text))
+            ' text after the last GO is the file's last batch
+            Assert.Equal({"003:t1", "004:t2"}, N(1).Nodes.Cast(Of TreeNode).Select(Function(B) B.Text))
+            Assert.Equal("DROP TABLE t2 -- no GO" & Environment.NewLine, Raw(N(1).Nodes(1)))
         End Using
     End Sub
 
