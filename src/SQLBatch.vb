@@ -147,7 +147,7 @@ Public Class SQLBatch
             If Node0.FullPath = FullPath Then current = True
 
             For Each Node1 As TreeNode In Node0.Nodes
-                If Node1.FullPath = FullPath = True Or current Then
+                If Node1.FullPath = FullPath Or current Then
                     current = True
                     ' Selecting the node fires TreeView1_AfterSelect, which loads that batch into
                     ' RichTextBox1. The execute below runs the box text, so this must come first,
@@ -180,7 +180,6 @@ Public Class SQLBatch
         ' loading and colouring are neither painted yellow nor taken as a user edit.
         Format = True
         RichTextBox1.Clear()
-        Dim Batch, RTF As String
         ' Only level-1 nodes are batches, so selecting a file node leaves the box empty.
         If e.Node.Level = 1 Then
             If e.Node.Tag IsNot Nothing Then
@@ -191,8 +190,7 @@ Public Class SQLBatch
                     Cursor = Cursors.WaitCursor
                     RichTextBox1.Enabled = False
                     ' выводим код
-                    Batch = DirectCast(e.Node.Tag, System.Collections.Specialized.StringDictionary).Item("raw")
-                    RichTextBox1.AppendText(Batch)
+                    RichTextBox1.AppendText(DirectCast(e.Node.Tag, System.Collections.Specialized.StringDictionary).Item("raw"))
                     ' Later passes repaint earlier ones. TABLE goes blue then blue-violet, LEFT
                     ' goes blue then magenta, and a keyword inside a string or comment ends up
                     ' brown or green. Keep this order.
@@ -206,8 +204,7 @@ Public Class SQLBatch
                     DirectCast(e.Node.Tag, System.Collections.Specialized.StringDictionary).Item("rtf") = RichTextBox1.Rtf
                 Else
                     'форматированный текст
-                    RTF = DirectCast(e.Node.Tag, System.Collections.Specialized.StringDictionary).Item("rtf")
-                    RichTextBox1.Rtf = RTF
+                    RichTextBox1.Rtf = DirectCast(e.Node.Tag, System.Collections.Specialized.StringDictionary).Item("rtf")
 
                 End If
             End If
