@@ -34,7 +34,9 @@ Public Class SQLBatch
                 S1 = SR.ReadLine
                 ' Only a line that is exactly GO ends a batch, so "go" or "GO " stays inside the
                 ' batch. The GO line itself is not stored.
-                If S1 = "GO" Then
+                If S1 <> "GO" Then SB.AppendLine(S1)
+                ' The end of the file ends the last batch too, unless only blank lines are left.
+                If S1 = "GO" OrElse (SR.EndOfStream AndAlso SB.ToString.Trim <> "") Then
                     Tag1 = New System.Collections.Specialized.StringDictionary
                     ' StringDictionary keys ignore case, so "Raw" stored here is read back as
                     ' "raw" when the node is selected.
@@ -44,19 +46,8 @@ Public Class SQLBatch
                     BNode.Tag = Tag1
                     SB.Length = 0
                     k += 1
-                Else
-                    SB.AppendLine(S1)
                 End If
             Loop
-            ' Text after the last GO, or in a file with no GO, is the file's last batch.
-            If SB.ToString.Trim <> "" Then
-                Tag1 = New System.Collections.Specialized.StringDictionary
-                Tag1.Add("Raw", SB.ToString)
-                S2 = k.ToString("D3") + ":" + GetBatchName(SB.ToString)
-                BNode = Node1.Nodes.Add(S2, S2, "i5.ico", "i0.ico")
-                BNode.Tag = Tag1
-                k += 1
-            End If
             SR.Close()
         Next
 
